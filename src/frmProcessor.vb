@@ -126,7 +126,7 @@ Public Class frmProcessor
             lblOverall.Text = "Resampling complete!"
             pbOverall.Value = 100
             'restore the clipboard contents
-            Clipboard.SetDataObject(uobject, True)
+            If uobject IsNot Nothing Then Clipboard.SetDataObject(uobject, True)
             If sfdSave.ShowDialog() <> DialogResult.Cancel Then
                 Try
                     aDoc.SaveAs(sfdSave.FileName, PbFileFormat.pbFilePublication, False)
