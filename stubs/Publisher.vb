@@ -99,7 +99,7 @@ Namespace Microsoft.Office.Interop.Publisher
             For Each aPage As Page In Pages
                 aLines.Add("page")
                 For Each aShape As Shape In aPage.Shapes
-                    aLines.Add(String.Join(vbTab, aShape.asFields))
+                    aLines.Add(aShape.sLine)
                 Next
             Next
             File.WriteAllLines(sFileName, aLines)
@@ -194,6 +194,15 @@ Namespace Microsoft.Office.Interop.Publisher
             PictureFormat = New PictureFormat(Me)
         End Sub
 
+        ''' <summary>
+        ''' The shape's line in the publication.
+        ''' </summary>
+        Friend ReadOnly Property sLine As String
+            Get
+                Return String.Join(vbTab, asFields)
+            End Get
+        End Property
+
         Public ReadOnly Property Type As PbShapeType
             Get
                 Return [Enum].Parse(GetType(PbShapeType), asFields(0))
@@ -216,7 +225,7 @@ Namespace Microsoft.Office.Interop.Publisher
         ''' Puts the shape's publication line on the clipboard, where Shapes.Paste takes it from.
         ''' </summary>
         Public Sub Copy()
-            System.Windows.Forms.Clipboard.SetText(String.Join(vbTab, asFields))
+            System.Windows.Forms.Clipboard.SetText(sLine)
         End Sub
     End Class
 

@@ -61,44 +61,47 @@ Public Class frmProcessorTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub DownsampleImageExportsAPictureAboveTheTargetAndRelinksIt()
-        ' 600 pixels placed 2 inches wide is 300 dpi.
-        Dim aDoc As Document = New Microsoft.Office.Interop.Publisher.Application().Open(MakePublication("page", PictureLine("pbPicture", 144, MakeImage("a.png", 600))), False, False, PbSaveOptions.pbDoNotSaveChanges)
-        Dim sFile As String = Path.Combine(sDir, "1.png")
+    ''' <summary>
+    ''' Opens a publication of that one picture, downsamples it to 150 dpi into the file, saves the
+    ''' publication and returns the picture's saved line.
+    ''' </summary>
+    Private Function Downsample(ByVal sLine As String, ByVal sFile As String) As String
+        Dim aDoc As Document = New Microsoft.Office.Interop.Publisher.Application().Open(MakePublication("page", sLine), False, False, PbSaveOptions.pbDoNotSaveChanges)
         Using oForm As New frmProcessor
             Assert.True(oForm.DownsampleImage(aDoc.Pages(1).Shapes.Item(1), sFile, PbPictureResolution.pbPictureResolutionDesktopPrint_150dpi))
         End Using
-        Assert.Equal(300, PixelWidth(sFile))
         aDoc.SaveAs(Path.Combine(sDir, "out.pub"), PbFileFormat.pbFilePublication, False)
-        Assert.Equal(PictureLine("pbLinkedPicture", 144, sFile), File.ReadAllLines(Path.Combine(sDir, "out.pub"))(1))
+        Return File.ReadAllLines(Path.Combine(sDir, "out.pub"))(1)
+    End Function
+
+    <Fact>
+    Public Sub DownsampleImageExportsAPictureAboveTheTargetAndRelinksIt()
+        ' 600 pixels placed 2 inches wide is 300 dpi.
+        Dim sFile As String = Path.Combine(sDir, "1.png")
+        Assert.Equal(PictureLine("pbLinkedPicture", 144, sFile), Downsample(PictureLine("pbPicture", 144, MakeImage("a.png", 600)), sFile))
+        Assert.Equal(300, PixelWidth(sFile))
     End Sub
 
     <Fact>
     Public Sub DownsampleImageLeavesAPictureAtTheTargetAndDeletesTheTargetFile()
         ' 300 pixels placed 2 inches wide is exactly 150 dpi.
         Dim sLine As String = PictureLine("pbPicture", 144, MakeImage("a.png", 300))
-        Dim aDoc As Document = New Microsoft.Office.Interop.Publisher.Application().Open(MakePublication("page", sLine), False, False, PbSaveOptions.pbDoNotSaveChanges)
         Dim sFile As String = MakeImage("1.png", 10)
-        Using oForm As New frmProcessor
-            Assert.True(oForm.DownsampleImage(aDoc.Pages(1).Shapes.Item(1), sFile, PbPictureResolution.pbPictureResolutionDesktopPrint_150dpi))
-        End Using
+        Assert.Equal(sLine, Downsample(sLine, sFile))
         Assert.False(File.Exists(sFile))
-        aDoc.SaveAs(Path.Combine(sDir, "out.pub"), PbFileFormat.pbFilePublication, False)
-        Assert.Equal(sLine, File.ReadAllLines(Path.Combine(sDir, "out.pub"))(1))
     End Sub
 
     ''' <summary>
     ''' Fills the window's boxes, checks 150 dpi and clicks Process, answering the save dialog, if it opens,
-    ''' with that file.
+    ''' with out.pub in the test's folder.
     ''' </summary>
-    Private Sub Process(ByVal sFileName As String, ByVal sFolder As String, ByVal sSaveAs As String)
+    Private Sub Process(ByVal sFileName As String, ByVal sFolder As String)
         Using oForm As New frmProcessor, aTimer As New Timer With {.Interval = 100}
             AddHandler aTimer.Tick, Sub()
                                         For Each aDialog As Form In System.Windows.Forms.Application.OpenForms
                                             If aDialog IsNot oForm Then
                                                 aTimer.Stop()
-                                                aDialog.ActiveControl.Text = sSaveAs
+                                                aDialog.ActiveControl.Text = Path.Combine(sDir, "out.pub")
                                                 aDialog.AcceptButton.PerformClick()
                                                 Exit For
                                             End If
@@ -120,7 +123,7 @@ Public Class frmProcessorTests
         Dim sFileName As String = MakePublication("page", PictureLine("pbPicture", 144, MakeImage("a.jpg", 600)), "pbTextFrame" & vbTab & "Hello",
                                                   "page", sAtTarget, PictureLine("pbLinkedPicture", 72, MakeImage("c.png", 400)))
         Dim sFolder As String = Directory.CreateDirectory(Path.Combine(sDir, "out")).FullName
-        Process(sFileName, sFolder, Path.Combine(sDir, "out.pub"))
+        Process(sFileName, sFolder)
         Assert.Equal({"1.jpg", "3.png"}, Directory.GetFiles(sFolder).Select(AddressOf Path.GetFileName).OrderBy(Function(s) s))
         Assert.Equal(300, PixelWidth(Path.Combine(sFolder, "1.jpg")))
         Assert.Equal(150, PixelWidth(Path.Combine(sFolder, "3.png")))
@@ -132,9 +135,9 @@ Public Class frmProcessorTests
     Public Sub ProcessStopsWithoutWritingOnAnEmptyFieldOrAMissingFolder()
         Dim sFileName As String = MakePublication("page", PictureLine("pbPicture", 144, MakeImage("a.png", 600)))
         Dim sFolder As String = Directory.CreateDirectory(Path.Combine(sDir, "out")).FullName
-        Process("", sFolder, Path.Combine(sDir, "out.pub"))
-        Process(sFileName, "", Path.Combine(sDir, "out.pub"))
-        Process(sFileName, Path.Combine(sDir, "missing"), Path.Combine(sDir, "out.pub"))
+        Process("", sFolder)
+        Process(sFileName, "")
+        Process(sFileName, Path.Combine(sDir, "missing"))
         Assert.Empty(Directory.GetFiles(sFolder))
         Assert.Equal({"a.png", "in.pub", "out"}, Directory.GetFileSystemEntries(sDir).Select(AddressOf Path.GetFileName).OrderBy(Function(s) s))
     End Sub
