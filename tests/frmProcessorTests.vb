@@ -95,8 +95,8 @@ Public Class frmProcessorTests
     ''' Fills the window's boxes, checks 150 dpi and clicks Process, answering the save dialog, if it opens,
     ''' with out.pub in the test's folder.
     ''' </summary>
-    Private Sub Process(ByVal sFileName As String, ByVal sFolder As String)
-        Using oForm As New frmProcessor, aTimer As New Timer With {.Interval = 100}
+    Private Sub Process(ByVal oForm As frmProcessor, ByVal sFileName As String, ByVal sFolder As String)
+        Using aTimer As New Timer With {.Interval = 100}
             AddHandler aTimer.Tick, Sub()
                                         For Each aDialog As Form In System.Windows.Forms.Application.OpenForms
                                             If aDialog IsNot oForm Then
@@ -123,7 +123,9 @@ Public Class frmProcessorTests
         Dim sFileName As String = MakePublication("page", PictureLine("pbPicture", 144, MakeImage("a.jpg", 600)), "pbTextFrame" & vbTab & "Hello",
                                                   "page", sAtTarget, PictureLine("pbLinkedPicture", 72, MakeImage("c.png", 400)))
         Dim sFolder As String = Directory.CreateDirectory(Path.Combine(sDir, "out")).FullName
-        Process(sFileName, sFolder)
+        Using oForm As New frmProcessor
+            Process(oForm, sFileName, sFolder)
+        End Using
         Assert.Equal({"1.jpg", "3.png"}, Directory.GetFiles(sFolder).Select(AddressOf Path.GetFileName).OrderBy(Function(s) s))
         Assert.Equal(300, PixelWidth(Path.Combine(sFolder, "1.jpg")))
         Assert.Equal(150, PixelWidth(Path.Combine(sFolder, "3.png")))
@@ -132,12 +134,18 @@ Public Class frmProcessorTests
     End Sub
 
     <Fact>
-    Public Sub ProcessStopsWithoutWritingOnAnEmptyFieldOrAMissingFolder()
+    Public Sub ProcessStopsWithoutWritingOnAnEmptyFieldAMissingFolderOrAnUnreadablePicture()
         Dim sFileName As String = MakePublication("page", PictureLine("pbPicture", 144, MakeImage("a.png", 600)))
         Dim sFolder As String = Directory.CreateDirectory(Path.Combine(sDir, "out")).FullName
-        Process("", sFolder)
-        Process(sFileName, "")
-        Process(sFileName, Path.Combine(sDir, "missing"))
+        Using oForm As New frmProcessor
+            Process(oForm, "", sFolder)
+            Process(oForm, sFileName, "")
+            Process(oForm, sFileName, Path.Combine(sDir, "missing"))
+            ' The error goes on, and the window is given back.
+            Assert.Throws(Of FileNotFoundException)(Sub() Process(oForm, MakePublication("page", PictureLine("pbPicture", 144, Path.Combine(sDir, "gone.png"))), sFolder))
+            Assert.True(oForm.Enabled)
+            Assert.Equal(168, oForm.Height)
+        End Using
         Assert.Empty(Directory.GetFiles(sFolder))
         Assert.Equal({"a.png", "in.pub", "out"}, Directory.GetFileSystemEntries(sDir).Select(AddressOf Path.GetFileName).OrderBy(Function(s) s))
     End Sub
