@@ -59,7 +59,6 @@ Public Class frmProcessor
                     Beep()
                     Return
                 End If
-                Dim vRes As Integer = GetVRes(aPageRes)
                 Dim aFSO As New Scripting.FileSystemObject
                 sFolderName = txtFolder.Text
                 If Not aFSO.FolderExists(sFolderName) Then
@@ -106,7 +105,6 @@ Public Class frmProcessor
                         pbPage.Value = Int(u / aPage.Shapes.Count * 100)
                         u += 1
                         System.Windows.Forms.Application.DoEvents()
-                        Dim ok As Boolean
                         If ((aShape.Type = PbShapeType.pbPicture) Or (aShape.Type = PbShapeType.pbLinkedPicture)) Then
                             s += 1
                             ' JPEG and WMF pictures keep their format; every other format is exported
@@ -119,7 +117,7 @@ Public Class frmProcessor
                                 Case Else
                                     PicFile = sFolderName & "\" & s & ".png"
                             End Select
-                            ok = DownsampleImage(aShape, PicFile, aPageRes)
+                            DownsampleImage(aShape, PicFile, aPageRes)
                         End If
                     Next aShape
                 Next aPage
