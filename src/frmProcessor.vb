@@ -86,36 +86,36 @@ Public Class frmProcessor
                 Dim aPage As Microsoft.Office.Interop.Publisher.Page
                 Dim aShape As Microsoft.Office.Interop.Publisher.Shape
                 Dim PicFile As String
-                ' s numbers pictures across the whole document, which keeps export file names unique.
-                ' t counts pages and u counts shapes on the current page.
-                Dim s As Integer = 0, t As Integer = 0, u As Integer = 0
+                ' iPicture numbers pictures across the whole document, which keeps export file names
+                ' unique. iPage counts pages and iShape counts shapes on the current page.
+                Dim iPicture As Integer = 0, iPage As Integer = 0, iShape As Integer = 0
                 For Each aPage In aDoc.Pages
                     aDoc.ActiveView.ActivePage = aPage
-                    lblOverall.Text = "Processing page " & t + 1 & " of " & aDoc.Pages.Count
+                    lblOverall.Text = "Processing page " & iPage + 1 & " of " & aDoc.Pages.Count
                     ' Progress is taken before the counter is incremented, so page 3 of 4 shows
                     ' Int(2/4*100) = 50.
-                    pbOverall.Value = Int(t / aDoc.Pages.Count * 100)
-                    t += 1
-                    u = 0
+                    pbOverall.Value = Int(iPage / aDoc.Pages.Count * 100)
+                    iPage += 1
+                    iShape = 0
                     ' The work runs on the UI thread, so DoEvents is needed for the labels and bars to
                     ' repaint.
                     System.Windows.Forms.Application.DoEvents()
                     For Each aShape In aPage.Shapes
-                        lblPage.Text = "Processing shape " & u + 1 & " of " & aPage.Shapes.Count
-                        pbPage.Value = Int(u / aPage.Shapes.Count * 100)
-                        u += 1
+                        lblPage.Text = "Processing shape " & iShape + 1 & " of " & aPage.Shapes.Count
+                        pbPage.Value = Int(iShape / aPage.Shapes.Count * 100)
+                        iShape += 1
                         System.Windows.Forms.Application.DoEvents()
                         If ((aShape.Type = PbShapeType.pbPicture) Or (aShape.Type = PbShapeType.pbLinkedPicture)) Then
-                            s += 1
+                            iPicture += 1
                             ' JPEG and WMF pictures keep their format; every other format is exported
                             ' as PNG.
                             Select Case aShape.PictureFormat.ImageFormat
                                 Case PbImageFormat.pbImageFormatJPEG
-                                    PicFile = sFolderName & "\" & s & ".jpg"
+                                    PicFile = sFolderName & "\" & iPicture & ".jpg"
                                 Case PbImageFormat.pbImageFormatWMF
-                                    PicFile = sFolderName & "\" & s & ".wmf"
+                                    PicFile = sFolderName & "\" & iPicture & ".wmf"
                                 Case Else
-                                    PicFile = sFolderName & "\" & s & ".png"
+                                    PicFile = sFolderName & "\" & iPicture & ".png"
                             End Select
                             DownsampleImage(aShape, PicFile, aPageRes)
                         End If
